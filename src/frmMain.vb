@@ -20,7 +20,7 @@ Public Class frmMain
             ' The port is read once, and the same hex string feeds both the log and the TCP send.
             strHex = PortsProcess.ReadHexChars(comPort)
 
-            If nDisplayMode = CommonParity.DisplayMode.TEXT Then
+            If nDisplayMode = CommonParity.DisplayMode.CharMode Then
                 strResultData = ByteProcess.HexCharsToString(strHex)
             Else
                 strResultData = strHex
@@ -55,7 +55,7 @@ Public Class frmMain
             strHex = ByteProcess.BytesToHexChars(oClient.ReadBytes())
         End If
 
-        If nDisplayMode = CommonParity.DisplayMode.TEXT Then
+        If nDisplayMode = CommonParity.DisplayMode.CharMode Then
             strResultData = ByteProcess.HexCharsToString(strHex)
         Else
             strResultData = strHex
@@ -86,7 +86,7 @@ Public Class frmMain
     ''' </summary>
     Private Sub DisplayData(ByVal strMark As String, ByVal strData As String)
         strResult += GetTimeStamp(10) & strMark & strData & vbCrLf
-        If nDisplayMode = CommonParity.DisplayMode.TEXT Then
+        If nDisplayMode = CommonParity.DisplayMode.CharMode Then
             DisplayString(txtResult, strResult, True)
         Else
             DisplayString(txtResult, strResult, False)
