@@ -25,13 +25,13 @@ Public Class frmSetup
 
             'select preselected port
             For ix = 0 To cmbPort.Items.Count - 1
-                ' If the current port is not in the list, no item is selected and the combo keeps
-                ' its text.
                 If (.PortName) = cmbPort.Items(ix) Then
                     Me.cmbPort.SelectedIndex = ix
                     Exit For
                 End If
             Next
+            ' A port that is not in the list, such as a typed path, is shown as it is named.
+            If Me.cmbPort.SelectedIndex = -1 Then Me.cmbPort.Text = .PortName
 
             'Load the baud rate
             Me.cmbBaudRate.Text = (.BaudRate)
