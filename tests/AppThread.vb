@@ -1,0 +1,142 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports Xunit
+
+''' <summary>
+''' Runs the program's main window as My.Application runs it: frmMain's default instance, on a
+''' thread of its own that pumps its messages. Dispose closes the window.
+''' </summary>
+Friend Class AppThread : Implements IDisposable
+    Public Main As frmMain
+    Private ReadOnly _thread As Threading.Thread
+
+    Public Sub New()
+        Dim shown As New Threading.ManualResetEvent(False)
+        _thread = New Threading.Thread(Sub()
+                                           Main = frmMain
+                                           AddHandler Main.Shown, Sub() shown.Set()
+                                           Application.Run(Main)
+                                       End Sub)
+        _thread.SetApartmentState(Threading.ApartmentState.STA)
+        _thread.Start()
+        Assert.True(shown.WaitOne(20000), "the main window did not open")
+    End Sub
+
+    ''' <summary>Runs f on the window's thread, as the window's own code runs.</summary>
+    Public Function UI(Of T)(f As Func(Of T)) As T
+        Return Main.Invoke(f)
+    End Function
+
+    ''' <summary>Clicks the button and waits for its handler.</summary>
+    Public Sub Press(button As Button)
+        Main.Invoke(New Action(AddressOf button.PerformClick))
+    End Sub
+
+    ''' <summary>Clicks the button and goes on at once, as a click that opens a modal box needs.</summary>
+    Public Sub Click(button As Button)
+        Main.BeginInvoke(New Action(AddressOf button.PerformClick))
+    End Sub
+
+    Public Function Log() As String
+        Return UI(Function() Main.txtResult.Text)
+    End Function
+
+    Public Sub WaitFor(condition As Func(Of Boolean), strWhat As String)
+        Dim until As Date = Now.AddSeconds(10)
+        Do Until condition()
+            If Now > until Then Throw New TimeoutException(strWhat)
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>The open form whose type has this name, once the window's thread shows it.</summary>
+    Public Function WaitForForm(strTypeName As String) As Form
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = strTypeName AndAlso f.Visible)
+                    Return found IsNot Nothing
+                End Function, strTypeName)
+        Return found
+    End Function
+
+    ''' <summary>Clicks Setup and returns the dialog once its Load, which sets the local IP last, is done.</summary>
+    Public Function OpenSetup() As frmSetup
+        Click(Main.btSetup)
+        Dim setup As frmSetup = WaitForForm("frmSetup")
+        WaitFor(Function() setup.lab_LocalIP.Text <> "", "the Setup dialog to load")
+        Return setup
+    End Function
+
+    ''' <summary>Waits until the modal box or dialog has closed and its ShowDialog has returned.</summary>
+    Public Sub WaitForModalEnd(box As Form)
+        Dim isModal As FieldInfo = GetType(Form).GetField("is_modal", BindingFlags.Instance Or BindingFlags.NonPublic)
+        WaitFor(Function() Not CBool(isModal.GetValue(box)), box.Text & " to close")
+    End Sub
+
+    ''' <summary>Waits for the message box, closes it and returns its caption and text.</summary>
+    Public Function CloseMessageBox() As String
+        Dim box As Form = WaitForForm("MessageBoxForm")
+        Dim strText As String = box.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)
+        box.Invoke(New Action(AddressOf box.Close))
+        WaitForModalEnd(box)
+        Return box.Text & ": " & strText
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Main.IsDisposed Then Main.BeginInvoke(New Action(AddressOf Main.Close))
+        ' A failed test may leave a modal box open, which keeps the window's thread running.
+        If Not _thread.Join(10000) Then _thread.Abort()
+    End Sub
+
+    '------ the peers: serial peer on the cable's other end, TCP peers on 127.0.0.1
+
+    ''' <summary>The program's end of the serial cable (stubs/serial).</summary>
+    Public Shared ReadOnly Property ComEnd As String = Environment.GetEnvironmentVariable("COMTCP_COM")
+
+    Public Shared Function OpenSerialPeer() As IO.Ports.SerialPort
+        Dim peer As New IO.Ports.SerialPort(Environment.GetEnvironmentVariable("COMTCP_PEER")) With {.ReadTimeout = 5000}
+        peer.Open()
+        peer.DiscardInBuffer()
+        Return peer
+    End Function
+
+    Public Shared Function ReadExactly(peer As IO.Ports.SerialPort, nCount As Integer) As Byte()
+        Dim results(nCount - 1) As Byte
+        Dim nRead As Integer = 0
+        While nRead < nCount
+            nRead += peer.Read(results, nRead, nCount - nRead)
+        End While
+        Return results
+    End Function
+
+    Public Shared Function ReadExactly(peer As NetworkStream, nCount As Integer) As Byte()
+        Dim results(nCount - 1) As Byte
+        Dim nRead As Integer = 0
+        While nRead < nCount
+            Dim n As Integer = peer.Read(results, nRead, nCount - nRead)
+            If n = 0 Then Throw New IO.EndOfStreamException
+            nRead += n
+        End While
+        Return results
+    End Function
+
+    Public Shared Function FreePort() As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    ''' <summary>The settings the next start loads: the defaults, the cable's port, and these.</summary>
+    Public Shared Sub SaveSettings(nMode As TCP_WorkMode, nDisplay As CommonParity.DisplayMode, Optional nPort As Integer = 0)
+        My.Settings.Reset()
+        My.Settings.PortName = ComEnd
+        My.Settings.WorkMode = nMode
+        My.Settings.DisplayMode = nDisplay
+        My.Settings.RemoteHost = "localhost"
+        My.Settings.RemotePort = nPort
+        My.Settings.LocalPort = nPort
+        My.Settings.Save()
+    End Sub
+End Class
