@@ -23,14 +23,18 @@ Friend Class AppThread : Implements IDisposable
         Assert.True(shown.WaitOne(20000), "the main window did not open")
     End Sub
 
-    ''' <summary>Runs f on the window's thread, as the window's own code runs.</summary>
+    ''' <summary>Runs the code on the window's thread, as the window's own code runs.</summary>
     Public Function UI(Of T)(f As Func(Of T)) As T
         Return Main.Invoke(f)
     End Function
 
+    Public Sub UI(action As Action)
+        Main.Invoke(action)
+    End Sub
+
     ''' <summary>Clicks the button and waits for its handler.</summary>
     Public Sub Press(button As Button)
-        Main.Invoke(New Action(AddressOf button.PerformClick))
+        UI(AddressOf button.PerformClick)
     End Sub
 
     ''' <summary>Clicks the button and goes on at once, as a click that opens a modal box needs.</summary>
@@ -50,6 +54,23 @@ Friend Class AppThread : Implements IDisposable
         Loop
     End Sub
 
+    Public Sub WaitForStatus(strStatus As String)
+        WaitFor(Function() UI(Function() Main.ts_TCP_Status.Text) = strStatus, strStatus)
+    End Sub
+
+    Public Sub WaitForLog(strText As String)
+        WaitFor(Function() Log.Contains(strText), strText)
+    End Sub
+
+    ''' <summary>In Server mode: Listen, and a peer connects from 127.0.0.1.</summary>
+    Public Function ListenAndTakePeer() As TcpClient
+        Press(Main.btConnect)
+        Dim peer As New TcpClient With {.ReceiveTimeout = 5000}
+        peer.Connect(IPAddress.Loopback, nLocalPort)
+        WaitForStatus("Connected")
+        Return peer
+    End Function
+
     ''' <summary>The open form whose type has this name, once the window's thread shows it.</summary>
     Public Function WaitForForm(strTypeName As String) As Form
         Dim found As Form = Nothing
@@ -68,18 +89,18 @@ Friend Class AppThread : Implements IDisposable
         Return setup
     End Function
 
-    ''' <summary>Waits until the modal box or dialog has closed and its ShowDialog has returned.</summary>
-    Public Sub WaitForModalEnd(box As Form)
+    ''' <summary>Clicks the dialog's button and waits until its ShowDialog has returned.</summary>
+    Public Sub CloseDialog(box As Form, button As Button)
+        box.Invoke(New Action(AddressOf button.PerformClick))
         Dim isModal As FieldInfo = GetType(Form).GetField("is_modal", BindingFlags.Instance Or BindingFlags.NonPublic)
         WaitFor(Function() Not CBool(isModal.GetValue(box)), box.Text & " to close")
     End Sub
 
-    ''' <summary>Waits for the message box, closes it and returns its caption and text.</summary>
+    ''' <summary>Waits for the message box, clicks its button and returns its caption and text.</summary>
     Public Function CloseMessageBox() As String
         Dim box As Form = WaitForForm("MessageBoxForm")
         Dim strText As String = box.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)
-        box.Invoke(New Action(AddressOf box.Close))
-        WaitForModalEnd(box)
+        CloseDialog(box, box.Controls.OfType(Of Button).Single)
         Return box.Text & ": " & strText
     End Function
 
@@ -101,16 +122,7 @@ Friend Class AppThread : Implements IDisposable
         Return peer
     End Function
 
-    Public Shared Function ReadExactly(peer As IO.Ports.SerialPort, nCount As Integer) As Byte()
-        Dim results(nCount - 1) As Byte
-        Dim nRead As Integer = 0
-        While nRead < nCount
-            nRead += peer.Read(results, nRead, nCount - nRead)
-        End While
-        Return results
-    End Function
-
-    Public Shared Function ReadExactly(peer As NetworkStream, nCount As Integer) As Byte()
+    Public Shared Function ReadExactly(peer As IO.Stream, nCount As Integer) As Byte()
         Dim results(nCount - 1) As Byte
         Dim nRead As Integer = 0
         While nRead < nCount
@@ -128,13 +140,19 @@ Friend Class AppThread : Implements IDisposable
         listener.Stop()
     End Function
 
+    ''' <summary>A listener on 127.0.0.1, and the settings to reach it.</summary>
+    Public Shared Function StartListener(nDisplay As CommonParity.DisplayMode) As TcpListener
+        StartListener = New TcpListener(IPAddress.Loopback, 0)
+        StartListener.Start()
+        SaveSettings(TCP_WorkMode.Client, nDisplay, CType(StartListener.LocalEndpoint, IPEndPoint).Port)
+    End Function
+
     ''' <summary>The settings the next start loads: the defaults, the cable's port, and these.</summary>
     Public Shared Sub SaveSettings(nMode As TCP_WorkMode, nDisplay As CommonParity.DisplayMode, Optional nPort As Integer = 0)
         My.Settings.Reset()
         My.Settings.PortName = ComEnd
         My.Settings.WorkMode = nMode
         My.Settings.DisplayMode = nDisplay
-        My.Settings.RemoteHost = "localhost"
         My.Settings.RemotePort = nPort
         My.Settings.LocalPort = nPort
         My.Settings.Save()

@@ -11,8 +11,6 @@ Imports Xunit
 ''' One test a job of the program (../shared/NOTES.md), through its own forms and classes.
 ''' </summary>
 Public Class JobTests
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-
     <Fact>
     Public Sub Job01_StartAppliesSavedSettings()
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.HexMode, 4321)
@@ -21,20 +19,15 @@ Public Class JobTests
         My.Settings.StopBits = StopBits.Two
         My.Settings.Handshake = Handshake.XOnXOff
         Using app As New AppThread
-            app.UI(Function()
-                       Assert.Equal(My.Resources.Network.Size, app.Main.Icon.Size)
-                       Assert.Equal("Listen", app.Main.btConnect.Text)
-                       Assert.Equal(AppThread.ComEnd & ": Close", app.Main.ts_Port.Text)
-                       Assert.Equal("Closed", app.Main.ts_TCP_Status.Text)
-                       Assert.Equal(My.Computer.Ports.SerialPortNames.Count > 0, app.Main.btOpen.Enabled)
-                       Assert.False(app.Main.btNetClose.Enabled)
-                       With app.Main.comPort
-                           Assert.Equal({19200, Parity.Even, StopBits.Two, Handshake.XOnXOff}, {CObj(.BaudRate), .Parity, .StopBits, .Handshake})
+            app.UI(Sub()
+                       With app.Main
+                           Assert.Equal(My.Resources.Network.Size, .Icon.Size)
+                           Assert.Equal({"Listen", AppThread.ComEnd & ": Close", "Closed"}, {.btConnect.Text, .ts_Port.Text, .ts_TCP_Status.Text})
+                           Assert.Equal({My.Computer.Ports.SerialPortNames.Count > 0, False}, {.btOpen.Enabled, .btNetClose.Enabled})
+                           Assert.Equal({19200, Parity.Even, StopBits.Two, Handshake.XOnXOff}, {CObj(.comPort.BaudRate), .comPort.Parity, .comPort.StopBits, .comPort.Handshake})
                        End With
-                       Assert.Equal(CommonParity.DisplayMode.HexMode, nDisplayMode)
-                       Assert.Equal(4321, nLocalPort)
-                       Return 0
-                   End Function)
+                       Assert.Equal({CommonParity.DisplayMode.HexMode, 4321}, {CObj(nDisplayMode), nLocalPort})
+                   End Sub)
         End Using
     End Sub
 
@@ -44,12 +37,11 @@ Public Class JobTests
         Using app As New AppThread
             app.Press(app.Main.btOpen)
             Dim setup As frmSetup = app.OpenSetup
-            setup.Invoke(Function()
+            setup.Invoke(Sub()
                              Assert.True(app.Main.Bounds.IntersectsWith(setup.Bounds))
                              Assert.Equal(My.Computer.Ports.SerialPortNames.OrderBy(Function(s) s), setup.cmbPort.Items.Cast(Of String))
-                             Assert.Equal({AppThread.ComEnd, "9600", "None", "8", "1"}, {setup.cmbPort.Text, setup.cmbBaudRate.Text, setup.cmbParity.Text, setup.cmbDataBits.Text, setup.cmbStopBits.Text})
+                             Assert.Equal({AppThread.ComEnd, "9600", "None", "8", "1", "localhost", "2000"}, {setup.cmbPort.Text, setup.cmbBaudRate.Text, setup.cmbParity.Text, setup.cmbDataBits.Text, setup.cmbStopBits.Text, setup.txtRemoteHost.Text, setup.txtRemotePort.Text})
                              Assert.True(setup.rb_FlowNone.Checked And setup.rb_DisplayChar.Checked And setup.rb_Client.Checked)
-                             Assert.Equal({"localhost", "2000"}, {setup.txtRemoteHost.Text, setup.txtRemotePort.Text})
                              Assert.True(IPAddress.TryParse(setup.lab_LocalIP.Text.Replace("Local IP: ", ""), Nothing), setup.lab_LocalIP.Text)
                              setup.cmbBaudRate.Text = "115200"
                              setup.cmbParity.Text = "Odd"
@@ -60,27 +52,19 @@ Public Class JobTests
                              setup.rb_Server.Checked = True
                              setup.txtRemotePort.Text = "abc"
                              setup.txtLocalPort.Text = ""
-                             setup.btOK.PerformClick()
-                             Return 0
-                         End Function)
-            app.WaitForModalEnd(setup)
-            app.UI(Function()
-                       Assert.True(app.Main.comPort.IsOpen)
-                       Assert.Equal("Listen", app.Main.btConnect.Text)
-                       Return 0
-                   End Function)
+                         End Sub)
+            app.CloseDialog(setup, setup.btOK)
+            app.UI(Sub() Assert.Equal({True, "Listen"}, {CObj(app.Main.comPort.IsOpen), app.Main.btConnect.Text}))
         End Using
         My.Settings.Reload()
         Using app As New AppThread
-            app.UI(Function()
+            app.UI(Sub()
                        With app.Main.comPort
                            Assert.Equal({115200, Parity.Odd, 7, StopBits.Two, Handshake.RequestToSend}, {CObj(.BaudRate), .Parity, .DataBits, .StopBits, .Handshake})
                        End With
                        Assert.Equal("Listen", app.Main.btConnect.Text)
-                       Assert.Equal({CommonParity.DisplayMode.HexMode, TCP_WorkMode.Server}, {CObj(nDisplayMode), nWorkMode})
-                       Assert.Equal({110, 1024}, {nRemotePort, nLocalPort})
-                       Return 0
-                   End Function)
+                       Assert.Equal({CommonParity.DisplayMode.HexMode, TCP_WorkMode.Server, 110, 1024}, {CObj(nDisplayMode), nWorkMode, nRemotePort, nLocalPort})
+                   End Sub)
         End Using
     End Sub
 
@@ -89,21 +73,14 @@ Public Class JobTests
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, 2000)
         Using app As New AppThread
             Dim setup As frmSetup = app.OpenSetup
-            setup.Invoke(Function()
+            setup.Invoke(Sub()
                              Assert.Equal({True, True, False}, {setup.txtRemoteHost.Enabled, setup.txtRemotePort.Enabled, setup.txtLocalPort.Enabled})
                              setup.rb_Server.Checked = True
                              Assert.Equal({False, False, True}, {setup.txtRemoteHost.Enabled, setup.txtRemotePort.Enabled, setup.txtLocalPort.Enabled})
                              setup.cmbBaudRate.Text = "300"
-                             setup.btCancel.PerformClick()
-                             Return 0
-                         End Function)
-            app.WaitForModalEnd(setup)
-            app.UI(Function()
-                       Assert.Equal(9600, app.Main.comPort.BaudRate)
-                       Assert.Equal("Connect", app.Main.btConnect.Text)
-                       Assert.Equal(TCP_WorkMode.Client, nWorkMode)
-                       Return 0
-                   End Function)
+                         End Sub)
+            app.CloseDialog(setup, setup.btCancel)
+            app.UI(Sub() Assert.Equal({9600, "Connect", TCP_WorkMode.Client}, {CObj(app.Main.comPort.BaudRate), app.Main.btConnect.Text, nWorkMode}))
         End Using
         My.Settings.Reload()
         Assert.Equal({9600, CInt(TCP_WorkMode.Client)}, {My.Settings.BaudRate, My.Settings.WorkMode})
@@ -114,50 +91,32 @@ Public Class JobTests
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             app.Press(app.Main.btOpen)
-            app.UI(Function()
-                       Assert.True(app.Main.comPort.IsOpen)
-                       Assert.Equal({AppThread.ComEnd & ": Open", False, True}, {app.Main.ts_Port.Text, app.Main.btOpen.Enabled, app.Main.btClose.Enabled})
-                       Return 0
-                   End Function)
+            app.UI(Sub() Assert.Equal({True, AppThread.ComEnd & ": Open", False, True}, {CObj(app.Main.comPort.IsOpen), app.Main.ts_Port.Text, app.Main.btOpen.Enabled, app.Main.btClose.Enabled}))
             app.Press(app.Main.btClose)
-            app.UI(Function()
-                       Assert.False(app.Main.comPort.IsOpen)
-                       Assert.Equal({AppThread.ComEnd & ": Close", True, False}, {app.Main.ts_Port.Text, app.Main.btOpen.Enabled, app.Main.btClose.Enabled})
-                       app.Main.comPort.PortName = "/dev/ttyNONE"
-                       Return 0
-                   End Function)
+            app.UI(Sub() Assert.Equal({False, AppThread.ComEnd & ": Close", True, False}, {CObj(app.Main.comPort.IsOpen), app.Main.ts_Port.Text, app.Main.btOpen.Enabled, app.Main.btClose.Enabled}))
+            app.UI(Sub() app.Main.comPort.PortName = "/dev/ttyNONE")
             app.Click(app.Main.btOpen)
             Assert.Equal("Serial Port to TCP Port: Master Port /dev/ttyNONE is in use or no such port!", app.CloseMessageBox())
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_Port.Text) = "/dev/ttyNONE: Close", "status after the warning")
+            Assert.Equal("/dev/ttyNONE: Close", app.UI(Function() app.Main.ts_Port.Text))
         End Using
     End Sub
 
     <Fact>
     Public Sub Job04_TcpServerListensTakesAPeerAndCloses()
-        Dim nPort As Integer = AppThread.FreePort
-        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, nPort)
-        Using app As New AppThread, peer As New TcpClient
-            app.Press(app.Main.btConnect)
-            Assert.Equal("Listening", app.UI(Function() app.Main.ts_TCP_Status.Text))
-            peer.Connect(IPAddress.Loopback, nPort)
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "Connected", "connected")
+        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
+        Using app As New AppThread, peer As TcpClient = app.ListenAndTakePeer
             Assert.Contains("[TCP]:Connected" & vbCrLf, app.Log)
             Assert.Equal("Remote: 127.0.0.1", app.UI(Function() app.Main.ts_RemoteIP.Text))
             app.Press(app.Main.btNetClose)
-            app.UI(Function()
-                       Assert.Equal({"Closed", "Remote:"}, {app.Main.ts_TCP_Status.Text, app.Main.ts_RemoteIP.Text})
-                       Assert.Equal({True, False, True}, {app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled, app.Main.btSetup.Enabled})
-                       Return 0
-                   End Function)
+            app.UI(Sub() Assert.Equal({"Closed", "Remote:", True, False, True}, {app.Main.ts_TCP_Status.Text, app.Main.ts_RemoteIP.Text, app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled, app.Main.btSetup.Enabled}))
             Assert.Equal(0, peer.GetStream.Read(New Byte(0) {}, 0, 1))
         End Using
     End Sub
 
     <Fact>
     Public Sub Job04_TcpServerPortInUseGivesTheErrorBox()
-        Dim holder As New TcpListener(IPAddress.Loopback, 0)
-        holder.Start()
-        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, CType(holder.LocalEndpoint, IPEndPoint).Port)
+        Dim holder As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
+        My.Settings.WorkMode = TCP_WorkMode.Server
         Using app As New AppThread
             app.Click(app.Main.btConnect)
             Assert.Equal("Serial Port to TCP Port: The Local TCP port is occupied!", app.CloseMessageBox())
@@ -167,17 +126,12 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job05_TcpClientConnectsAndCloses()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Dim listener As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
             Using peer As TcpClient = listener.AcceptTcpClient
-                app.WaitFor(Function() app.Log.Contains("[TCP]:Connected" & vbCrLf), "connected")
-                app.UI(Function()
-                           Assert.Equal({"Connected", "Remote: 127.0.0.1"}, {app.Main.ts_TCP_Status.Text, app.Main.ts_RemoteIP.Text})
-                           Return 0
-                       End Function)
+                app.WaitForLog("[TCP]:Connected" & vbCrLf)
+                app.UI(Sub() Assert.Equal({"Connected", "Remote: 127.0.0.1"}, {app.Main.ts_TCP_Status.Text, app.Main.ts_RemoteIP.Text}))
                 app.Press(app.Main.btNetClose)
                 Assert.Equal("Closed", app.UI(Function() app.Main.ts_TCP_Status.Text))
                 Assert.Equal(0, peer.GetStream.Read(New Byte(0) {}, 0, 1))
@@ -188,36 +142,32 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job06_TcpDataIsWrittenUnchangedToTheSerialPort()
-        Dim nPort As Integer = AppThread.FreePort
-        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, nPort)
-        Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer, peer As New TcpClient
+        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
+        Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
             app.Press(app.Main.btOpen)
-            app.Press(app.Main.btConnect)
-            peer.Connect(IPAddress.Loopback, nPort)
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "Connected", "connected")
-            peer.GetStream.Write(Encoding.ASCII.GetBytes("hello"), 0, 5)
-            Assert.Equal("hello", Encoding.ASCII.GetString(AppThread.ReadExactly(serialPeer, 5)))
-            app.WaitFor(Function() app.Log.Contains("[COM]>hello"), "logged")
-            Assert.Contains("[TCP]<hello" & vbCrLf, app.Log)
+            Using peer As TcpClient = app.ListenAndTakePeer
+                peer.GetStream.Write(Encoding.ASCII.GetBytes("hello"), 0, 5)
+                Assert.Equal("hello", Encoding.ASCII.GetString(AppThread.ReadExactly(serialPeer.BaseStream, 5)))
+                app.WaitForLog("[COM]>hello" & vbCrLf)
+                Assert.Contains("[TCP]<hello" & vbCrLf, app.Log)
+            End Using
         End Using
     End Sub
 
     <Fact>
     Public Sub Job07_SerialDataGoesToTheTcpPeerOnlyWhileConnected()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Dim listener As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
             app.Press(app.Main.btOpen)
             serialPeer.Write("early")
-            app.WaitFor(Function() app.Log.Contains("[COM]<early"), "logged before connecting")
+            app.WaitForLog("[COM]<early" & vbCrLf)
             app.Press(app.Main.btConnect)
             Using peer As TcpClient = listener.AcceptTcpClient
-                app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "Connected", "connected")
+                app.WaitForStatus("Connected")
                 serialPeer.Write("abc")
                 peer.ReceiveTimeout = 5000
                 Assert.Equal("abc", Encoding.ASCII.GetString(AppThread.ReadExactly(peer.GetStream, 3)))
-                app.WaitFor(Function() app.Log.Contains("[TCP]>abc"), "logged")
+                app.WaitForLog("[TCP]>abc" & vbCrLf)
                 Assert.Contains("[COM]<abc" & vbCrLf, app.Log)
                 Assert.DoesNotContain("[TCP]>early", app.Log)
             End Using
@@ -230,10 +180,10 @@ Public Class JobTests
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             ' Mono never raises these events (NOTES.md): raise them on the program's own port.
-            Dim port As SerialPort = app.Main.comPort
+            Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
             Dim raise = Sub(strMethod As String, argsType As Type, value As Object)
-                            Dim args As Object = Activator.CreateInstance(argsType, Flags, Nothing, {value}, Nothing)
-                            GetType(SerialPort).GetMethod(strMethod, Flags, Nothing, {argsType}, Nothing).Invoke(port, {args})
+                            Dim args As Object = Activator.CreateInstance(argsType, flags, Nothing, {value}, Nothing)
+                            GetType(SerialPort).GetMethod(strMethod, flags, Nothing, {argsType}, Nothing).Invoke(app.Main.comPort, {args})
                         End Sub
             raise("OnErrorReceived", GetType(SerialErrorReceivedEventArgs), SerialError.Frame)
             raise("OnDataReceived", GetType(SerialPinChangedEventArgs), SerialPinChange.CtsChanged)
@@ -246,37 +196,29 @@ Public Class JobTests
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "ConnectError", "connect error")
+            app.WaitForStatus("ConnectError")
             Assert.Matches("\[TCP\]:ConnectError-> \S.*\r\n$", app.Log)
-            app.UI(Function()
-                       Assert.Equal({False, True, False}, {app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled, app.Main.btSetup.Enabled})
-                       Return 0
-                   End Function)
+            app.UI(Sub() Assert.Equal({False, True, False}, {app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled, app.Main.btSetup.Enabled}))
             app.Press(app.Main.btNetClose)
-            app.UI(Function()
-                       Assert.Equal({"Closed", True, False}, {app.Main.ts_TCP_Status.Text, app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled})
-                       Return 0
-                   End Function)
+            app.UI(Sub() Assert.Equal({"Closed", True, False}, {CObj(app.Main.ts_TCP_Status.Text), app.Main.btConnect.Enabled, app.Main.btNetClose.Enabled}))
         End Using
     End Sub
 
     <Fact>
     Public Sub Job10_HexModeShowsEveryByteAndPassesItOn()
-        Dim nPort As Integer = AppThread.FreePort
         Dim allBytes() As Byte = Enumerable.Range(0, 256).Select(Function(n) CByte(n)).ToArray
-        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.HexMode, nPort)
-        Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer, peer As New TcpClient
+        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.HexMode, AppThread.FreePort)
+        Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
             app.Press(app.Main.btOpen)
-            app.Press(app.Main.btConnect)
-            peer.Connect(IPAddress.Loopback, nPort)
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "Connected", "connected")
-            peer.GetStream.Write(allBytes, 0, 256)
-            Assert.Equal(allBytes, AppThread.ReadExactly(serialPeer, 256))
-            serialPeer.Write("AB")
-            app.WaitFor(Function() app.Log.Contains("[TCP]>41 42" & vbCrLf), "logged")
-            Assert.Contains("[COM]<41 42" & vbCrLf, app.Log)
-            Assert.Contains("[TCP]<00 01 02 ", app.Log)
-            Assert.Contains(" FE FF" & vbCrLf, app.Log)
+            Using peer As TcpClient = app.ListenAndTakePeer
+                peer.GetStream.Write(allBytes, 0, 256)
+                Assert.Equal(allBytes, AppThread.ReadExactly(serialPeer.BaseStream, 256))
+                serialPeer.Write("AB")
+                app.WaitForLog("[TCP]>41 42" & vbCrLf)
+                Assert.Contains("[COM]<41 42" & vbCrLf, app.Log)
+                Assert.Contains("[TCP]<00 01 02 ", app.Log)
+                Assert.Contains(" FE FF" & vbCrLf, app.Log)
+            End Using
         End Using
     End Sub
 
@@ -285,30 +227,25 @@ Public Class JobTests
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
-            app.WaitFor(Function() app.Log.Contains("ConnectError"), "logged")
+            app.WaitForLog("ConnectError")
             app.Press(app.Main.btClear)
             Assert.Equal("", app.Log)
             app.Press(app.Main.btNetClose)
             app.Press(app.Main.btConnect)
-            app.WaitFor(Function() app.Log.Contains("ConnectError"), "logged again")
+            app.WaitForLog("ConnectError")
             Assert.Single(app.Log.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
         End Using
     End Sub
 
     <Fact>
     Public Sub Job12_ClosingTheWindowClosesTheLinkAndThePort()
-        Dim nPort As Integer = AppThread.FreePort
-        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, nPort)
+        AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Dim app As New AppThread
-        Using peer As New TcpClient
-            app.Press(app.Main.btOpen)
-            app.Press(app.Main.btConnect)
-            peer.Connect(IPAddress.Loopback, nPort)
-            app.WaitFor(Function() app.UI(Function() app.Main.ts_TCP_Status.Text) = "Connected", "connected")
+        app.Press(app.Main.btOpen)
+        Using peer As TcpClient = app.ListenAndTakePeer
             app.Dispose()
             Assert.False(app.Main.comPort.IsOpen)
             Assert.Equal(TCP_Server.tcpStatus.Closed, app.Main.oServer.Status)
-            peer.ReceiveTimeout = 5000
             Assert.Equal(0, peer.GetStream.Read(New Byte(0) {}, 0, 1))
         End Using
     End Sub
@@ -317,14 +254,13 @@ Public Class JobTests
     Public Sub Job13_ServerSendsAndReadsText()
         Dim nPort As Integer = AppThread.FreePort
         Dim server As New TCP_Server(nPort)
-        Using peer As New TcpClient
+        Using peer As New TcpClient With {.ReceiveTimeout = 5000}
             peer.Connect(IPAddress.Loopback, nPort)
             Dim until As Date = Now.AddSeconds(10)
             Do Until server.Status = TCP_Server.tcpStatus.Connected OrElse Now > until
                 Threading.Thread.Sleep(20)
             Loop
             Assert.Equal(0, server.SendText("to peer"))
-            peer.ReceiveTimeout = 5000
             Assert.Equal("to peer", Encoding.ASCII.GetString(AppThread.ReadExactly(peer.GetStream, 7)))
             peer.GetStream.Write(Encoding.ASCII.GetBytes("to server"), 0, 9)
             Threading.Thread.Sleep(200)

@@ -18,7 +18,7 @@ Public Class RulesTests
             Assert.Equal(0, PortsProcess.OpenPort(port, 0))
             Dim sent = Function(nCheck As CommonParity.CheckMode, nMark As CommonParity.EndMark, nCount As Integer)
                            PortsProcess.SendBytes(port, "81 C2 03", nCheck, nMark)
-                           Return ByteProcess.BytesToHexChars(AppThread.ReadExactly(peer, nCount))
+                           Return ByteProcess.BytesToHexChars(AppThread.ReadExactly(peer.BaseStream, nCount))
                        End Function
             Assert.Equal("81 C2 03", sent(CommonParity.CheckMode.Chk_None, CommonParity.EndMark.Add_None, 3))
             Assert.Equal("81 C2 03 40 0D", sent(CommonParity.CheckMode.Chk_Xor, CommonParity.EndMark.Add_CR, 5))
