@@ -147,9 +147,19 @@ Friend Class AppThread : Implements IDisposable
         SaveSettings(TCP_WorkMode.Client, nDisplay, CType(StartListener.LocalEndpoint, IPEndPoint).Port)
     End Function
 
+    Public Shared Function Accept(listener As TcpListener) As TcpClient
+        Dim accepting As Task(Of TcpClient) = listener.AcceptTcpClientAsync
+        Assert.True(accepting.Wait(10000), "no connection")
+        accepting.Result.ReceiveTimeout = 5000
+        Return accepting.Result
+    End Function
+
     ''' <summary>The settings the next start loads: the defaults, the cable's port, and these.</summary>
     Public Shared Sub SaveSettings(nMode As TCP_WorkMode, nDisplay As CommonParity.DisplayMode, Optional nPort As Integer = 0)
-        My.Settings.Reset()
+        ' Mono's Settings.Reset leaves empty values where no user.config is yet: set the defaults.
+        For Each setting As System.Configuration.SettingsProperty In My.Settings.Properties
+            My.Settings(setting.Name) = Convert.ChangeType(setting.DefaultValue, setting.PropertyType)
+        Next
         My.Settings.PortName = ComEnd
         My.Settings.WorkMode = nMode
         My.Settings.DisplayMode = nDisplay

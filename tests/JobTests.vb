@@ -129,7 +129,7 @@ Public Class JobTests
         Dim listener As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
-            Using peer As TcpClient = listener.AcceptTcpClient
+            Using peer As TcpClient = AppThread.Accept(listener)
                 app.WaitForLog("[TCP]:Connected" & vbCrLf)
                 app.UI(Sub() Assert.Equal({"Connected", "Remote: 127.0.0.1"}, {app.Main.ts_TCP_Status.Text, app.Main.ts_RemoteIP.Text}))
                 app.Press(app.Main.btNetClose)
@@ -162,10 +162,9 @@ Public Class JobTests
             serialPeer.Write("early")
             app.WaitForLog("[COM]<early" & vbCrLf)
             app.Press(app.Main.btConnect)
-            Using peer As TcpClient = listener.AcceptTcpClient
+            Using peer As TcpClient = AppThread.Accept(listener)
                 app.WaitForStatus("Connected")
                 serialPeer.Write("abc")
-                peer.ReceiveTimeout = 5000
                 Assert.Equal("abc", Encoding.ASCII.GetString(AppThread.ReadExactly(peer.GetStream, 3)))
                 app.WaitForLog("[TCP]>abc" & vbCrLf)
                 Assert.Contains("[COM]<abc" & vbCrLf, app.Log)
