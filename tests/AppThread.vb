@@ -46,7 +46,7 @@ Friend Class AppThread : Implements IDisposable
         Return UI(Function() Main.txtResult.Text)
     End Function
 
-    Public Sub WaitFor(condition As Func(Of Boolean), strWhat As String)
+    Public Shared Sub WaitFor(condition As Func(Of Boolean), strWhat As String)
         Dim until As Date = Now.AddSeconds(10)
         Do Until condition()
             If Now > until Then Throw New TimeoutException(strWhat)

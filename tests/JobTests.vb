@@ -255,10 +255,7 @@ Public Class JobTests
         Dim server As New TCP_Server(nPort)
         Using peer As New TcpClient With {.ReceiveTimeout = 5000}
             peer.Connect(IPAddress.Loopback, nPort)
-            Dim until As Date = Now.AddSeconds(10)
-            Do Until server.Status = TCP_Server.tcpStatus.Connected OrElse Now > until
-                Threading.Thread.Sleep(20)
-            Loop
+            AppThread.WaitFor(Function() server.Status = TCP_Server.tcpStatus.Connected, "connected")
             Assert.Equal(0, server.SendText("to peer"))
             Assert.Equal("to peer", Encoding.ASCII.GetString(AppThread.ReadExactly(peer.GetStream, 7)))
             peer.GetStream.Write(Encoding.ASCII.GetBytes("to server"), 0, 9)
