@@ -130,52 +130,57 @@ Public Class frmSetup
         isOpened = comPort.IsOpen
         ' PortName and the other settings are applied while the port is closed, because SerialPort
         ' refuses a new PortName on an open port. The port is reopened afterwards only if it was
-        ' open before.
+        ' open before, also when a setting is rejected; then the dialog stays open to correct it.
         If isOpened Then PortsProcess.ClosePort(frmMain.comPort)
 
-        'COM
-        comPort.PortName = Me.cmbPort.Text
-        'Baud rate
-        comPort.BaudRate = Integer.Parse(Me.cmbBaudRate.Text)
-        'Parity
-        Select Case (Me.cmbParity.Text)
-            ' Any text other than these four names, including "None", gives Parity.None.
-            Case Is = "Odd"
-                comPort.Parity = Parity.Odd
-            Case Is = "Even"
-                comPort.Parity = Parity.Even
-            Case Is = "Mark"
-                comPort.Parity = Parity.Mark
-            Case Is = "Space"
-                comPort.Parity = Parity.Space
-            Case Else
-                comPort.Parity = Parity.None
+        Try
+            'COM
+            comPort.PortName = Me.cmbPort.Text
+            'Baud rate
+            comPort.BaudRate = Integer.Parse(Me.cmbBaudRate.Text)
+            'Parity
+            Select Case (Me.cmbParity.Text)
+                ' Any text other than these four names, including "None", gives Parity.None.
+                Case Is = "Odd"
+                    comPort.Parity = Parity.Odd
+                Case Is = "Even"
+                    comPort.Parity = Parity.Even
+                Case Is = "Mark"
+                    comPort.Parity = Parity.Mark
+                Case Is = "Space"
+                    comPort.Parity = Parity.Space
+                Case Else
+                    comPort.Parity = Parity.None
 
-        End Select
+            End Select
 
-        'Set Handshake
-        If rb_FlowNone.Checked Then _
-            comPort.Handshake = Handshake.None
-        If rb_FlowXOnXOff.Checked Then _
-            comPort.Handshake = Handshake.XOnXOff
-        If rb_FlowRequestToSend.Checked Then _
-            comPort.Handshake = Handshake.RequestToSend
-        If rb_FlowAll.Checked Then _
-            comPort.Handshake = Handshake.RequestToSendXOnXOff
+            'Set Handshake
+            If rb_FlowNone.Checked Then _
+                comPort.Handshake = Handshake.None
+            If rb_FlowXOnXOff.Checked Then _
+                comPort.Handshake = Handshake.XOnXOff
+            If rb_FlowRequestToSend.Checked Then _
+                comPort.Handshake = Handshake.RequestToSend
+            If rb_FlowAll.Checked Then _
+                comPort.Handshake = Handshake.RequestToSendXOnXOff
 
-        'Data bits
-        comPort.DataBits = Integer.Parse(Me.cmbDataBits.Text)
-        'Stop Bits
-        If Me.cmbStopBits.Text = "1.5" Then
-            comPort.StopBits = StopBits.OnePointFive
-        Else
-            ' Only "1" and "2" reach this cast, and they match StopBits.One and StopBits.Two.
-            ' "1.5" is handled above because Integer.Parse would reject it.
-            comPort.StopBits = CType(Integer.Parse(Me.cmbStopBits.Text), StopBits)
-        End If
-
-        'open port
-        If isOpened Then PortsProcess.OpenPort(frmMain.comPort, 50)
+            'Data bits
+            comPort.DataBits = Integer.Parse(Me.cmbDataBits.Text)
+            'Stop Bits
+            If Me.cmbStopBits.Text = "1.5" Then
+                comPort.StopBits = StopBits.OnePointFive
+            Else
+                ' Only "1" and "2" reach this cast, and they match StopBits.One and StopBits.Two.
+                ' "1.5" is handled above because Integer.Parse would reject it.
+                comPort.StopBits = CType(Integer.Parse(Me.cmbStopBits.Text), StopBits)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        Finally
+            'open port
+            If isOpened Then PortsProcess.OpenPort(frmMain.comPort, 50)
+        End Try
 
         'TCP
         strRemoteHost = Me.txtRemoteHost.Text

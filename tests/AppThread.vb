@@ -105,8 +105,9 @@ Friend Class AppThread : Implements IDisposable
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Main.IsDisposed Then Main.BeginInvoke(New Action(AddressOf Main.Close))
-        ' A failed test may leave a modal box open, which keeps the window's thread running.
+        ' A failed test may leave a modal box open, which keeps the window's thread running: the
+        ' boxes close first.
+        If Not Main.IsDisposed Then Main.BeginInvoke(New Action(Sub() Application.OpenForms.Cast(Of Form).Reverse.ToList.ForEach(Sub(f) f.Close())))
         If Not _thread.Join(10000) Then _thread.Abort()
     End Sub
 

@@ -43,6 +43,13 @@ Public Class JobTests
                              Assert.Equal({AppThread.ComEnd, "9600", "None", "8", "1", "localhost", "2000"}, {setup.cmbPort.Text, setup.cmbBaudRate.Text, setup.cmbParity.Text, setup.cmbDataBits.Text, setup.cmbStopBits.Text, setup.txtRemoteHost.Text, setup.txtRemotePort.Text})
                              Assert.True(setup.rb_FlowNone.Checked And setup.rb_DisplayChar.Checked And setup.rb_Client.Checked)
                              Assert.True(IPAddress.TryParse(setup.lab_LocalIP.Text.Replace("Local IP: ", ""), Nothing), setup.lab_LocalIP.Text)
+                             setup.cmbBaudRate.Text = "fast"
+                         End Sub)
+            ' A rejected setting gives the warning, and the port is open again behind the dialog.
+            setup.BeginInvoke(New Action(AddressOf setup.btOK.PerformClick))
+            Assert.StartsWith("Setup: ", app.CloseMessageBox())
+            setup.Invoke(Sub()
+                             Assert.True(app.Main.comPort.IsOpen And setup.Visible)
                              setup.cmbBaudRate.Text = "115200"
                              setup.cmbParity.Text = "Odd"
                              setup.cmbDataBits.Text = "7"
