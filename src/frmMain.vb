@@ -277,8 +277,8 @@ Public Class frmMain
     Private Sub btConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btConnect.Click
         ts_RemoteIP.Text = "Remote:"
         btConnect.Enabled = False
-        ' Setup stays disabled until btNetClose_Click, so settings can't change under an active
-        ' link.
+        ' Setup stays disabled until btNetClose_Click, or a Listen that fails, so settings can't
+        ' change under an active link.
         btSetup.Enabled = False  'avoid to setup in listen mode
 
         If nWorkMode = TCP_WorkMode.Server Then  'Server Mode
@@ -291,6 +291,8 @@ Public Class frmMain
                 SetServerStatus()
             Catch ex As Exception
                 MessageBox.Show("The Local TCP port is occupied!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                btConnect.Enabled = True
+                btSetup.Enabled = True
             End Try
 
         Else  'Client Mode

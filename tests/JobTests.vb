@@ -127,6 +127,7 @@ Public Class JobTests
         Using app As New AppThread
             app.Click(app.Main.btConnect)
             Assert.Equal("Serial Port to TCP Port: The Local TCP port is occupied!", app.CloseMessageBox())
+            app.UI(Sub() Assert.Equal({True, True, False}, {app.Main.btConnect.Enabled, app.Main.btSetup.Enabled, app.Main.btNetClose.Enabled}))
         End Using
         holder.Stop()
     End Sub
