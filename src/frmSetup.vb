@@ -40,6 +40,7 @@ Public Class frmSetup
             Me.cmbParity.Text = .Parity.ToString
             Me.cmbDataBits.Text = (.DataBits)
             Me.cmbStopBits.Text = (.StopBits)
+            If .StopBits = StopBits.OnePointFive Then Me.cmbStopBits.Text = "1.5"
         End With
         'end of comport  settings
         'TCP settings
