@@ -102,13 +102,13 @@ Public Class TCP_Server : Inherits TcpListener
     Public Sub New(nLocalPort As Integer)
         ' 포트번호(nLocalPort)
         MyBase.New(IPAddress.Any, nLocalPort)
-        _tcpServer = New TcpListener(IPAddress.Any, nLocalPort)
+        _tcpServer = Me
         ' Must be set before Start. It keeps other sockets from binding the same port.
         _tcpServer.ExclusiveAddressUse = True
         _tcpServer.Start()
+        _tcpStatus = tcpStatus.Listening
         _threadConnect = New Threading.Thread(AddressOf WaitConnect)
         _threadConnect.Start()
-        _tcpStatus = tcpStatus.Listening
     End Sub
 
     Public Sub Close()
@@ -160,6 +160,6 @@ Public Class TCP_Server : Inherits TcpListener
 
     Public Function ReadText() As String
         ' 수신 데이터를 문자열로 처리
-        Return System.Text.Encoding.ASCII.GetString(Me.ReadBytes)
+        Return System.Text.Encoding.ASCII.GetString(If(Me.ReadBytes, {}))
     End Function
 End Class
