@@ -46,7 +46,7 @@ Public Class JobTests
                              setup.cmbBaudRate.Text = "fast"
                          End Sub)
             ' A rejected setting gives the warning, and the port is open again behind the dialog.
-            setup.BeginInvoke(New Action(AddressOf setup.btOK.PerformClick))
+            app.Click(setup.btOK)
             Assert.StartsWith("Setup: ", app.CloseMessageBox())
             setup.Invoke(Sub()
                              Assert.True(app.Main.comPort.IsOpen And setup.Visible)
