@@ -8,11 +8,11 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One test a job of the program (../shared/NOTES.md), through its own forms and classes.
+''' One test for each job of the program, through its own forms and classes.
 ''' </summary>
 Public Class JobTests
     <Fact>
-    Public Sub Job01_StartAppliesSavedSettings()
+    Public Sub StartAppliesSavedSettings()
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.HexMode, 4321)
         My.Settings.BaudRate = 19200
         My.Settings.Parity = Parity.Even
@@ -32,7 +32,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_SetupOKAppliesAndSavesForTheNextStart()
+    Public Sub SetupOKAppliesAndSavesForTheNextStart()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, 2000)
         Using app As New AppThread
             app.Press(app.Main.btOpen)
@@ -76,7 +76,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_SetupCancelChangesNothingAndModeEnablesItsFields()
+    Public Sub SetupCancelChangesNothingAndModeEnablesItsFields()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, 2000)
         Using app As New AppThread
             Dim setup As frmSetup = app.OpenSetup
@@ -94,7 +94,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_SerialOpenCloseAndMissingPortWarning()
+    Public Sub SerialOpenCloseAndMissingPortWarning()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             app.Press(app.Main.btOpen)
@@ -109,7 +109,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_TcpServerListensTakesAPeerAndCloses()
+    Public Sub TcpServerListensTakesAPeerAndCloses()
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread, peer As TcpClient = app.ListenAndTakePeer
             Assert.Contains("[TCP]:Connected" & vbCrLf, app.Log)
@@ -121,7 +121,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_TcpServerPortInUseGivesTheErrorBox()
+    Public Sub TcpServerPortInUseGivesTheErrorBox()
         Dim holder As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         My.Settings.WorkMode = TCP_WorkMode.Server
         Using app As New AppThread
@@ -133,7 +133,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_TcpClientConnectsAndCloses()
+    Public Sub TcpClientConnectsAndCloses()
         Dim listener As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
@@ -149,7 +149,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_TcpDataIsWrittenUnchangedToTheSerialPort()
+    Public Sub TcpDataIsWrittenUnchangedToTheSerialPort()
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
             app.Press(app.Main.btOpen)
@@ -163,7 +163,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_SerialDataGoesToTheTcpPeerOnlyWhileConnected()
+    Public Sub SerialDataGoesToTheTcpPeerOnlyWhileConnected()
         Dim listener As TcpListener = AppThread.StartListener(CommonParity.DisplayMode.CharMode)
         Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
             app.Press(app.Main.btOpen)
@@ -183,10 +183,10 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_SerialLineEventsAreLogged()
+    Public Sub SerialLineEventsAreLogged()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode)
         Using app As New AppThread
-            ' Mono never raises these events (NOTES.md): raise them on the program's own port.
+            ' Mono never raises these events: raise them on the program's own port.
             Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
             Dim raise = Sub(strMethod As String, argsType As Type, value As Object)
                             Dim args As Object = Activator.CreateInstance(argsType, flags, Nothing, {value}, Nothing)
@@ -199,7 +199,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_FailedConnectIsLoggedAndTheButtonsFollow()
+    Public Sub FailedConnectIsLoggedAndTheButtonsFollow()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
@@ -212,7 +212,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_HexModeShowsEveryByteAndPassesItOn()
+    Public Sub HexModeShowsEveryByteAndPassesItOn()
         Dim allBytes() As Byte = Enumerable.Range(0, 256).Select(Function(n) CByte(n)).ToArray
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.HexMode, AppThread.FreePort)
         Using app As New AppThread, serialPeer As SerialPort = AppThread.OpenSerialPeer
@@ -230,7 +230,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_ClearEmptiesTheLog()
+    Public Sub ClearEmptiesTheLog()
         AppThread.SaveSettings(TCP_WorkMode.Client, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Using app As New AppThread
             app.Press(app.Main.btConnect)
@@ -245,7 +245,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_ClosingTheWindowClosesTheLinkAndThePort()
+    Public Sub ClosingTheWindowClosesTheLinkAndThePort()
         AppThread.SaveSettings(TCP_WorkMode.Server, CommonParity.DisplayMode.CharMode, AppThread.FreePort)
         Dim app As New AppThread
         app.Press(app.Main.btOpen)
@@ -258,7 +258,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ServerSendsAndReadsText()
+    Public Sub ServerSendsAndReadsText()
         Dim nPort As Integer = AppThread.FreePort
         Dim server As New TCP_Server(nPort)
         Using peer As New TcpClient With {.ReceiveTimeout = 5000}
